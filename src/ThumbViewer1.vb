@@ -33,6 +33,7 @@ Public Class ThumbViewer1
             urls.Clear()
             onmouse = -1
             Me.AutoScrollMinSize = New Size(156, 0)
+            Me.Invalidate()
         End If
     End Sub
 
@@ -66,6 +67,8 @@ Public Class ThumbViewer1
                 If imgheight > sizeThumb Then
                     rect.Width = images(i).Size.Width * sizeThumb / imgheight
                     rect.Height = images(i).Size.Height * sizeThumb / imgheight
+                Else
+                    rect.Size = images(i).Size
                 End If
                 ' Centre the shorter side inside the 146 px square.
                 If rect.Width < sizeThumb Then rect.X = rect.X + (sizeThumb - rect.Width) / 2

@@ -73,6 +73,22 @@ Public Class ThumbViewer1Tests
     End Sub
 
     <Fact>
+    Public Sub SmallImageKeepsItsSizeCentred()
+        Using v As New Viewer()
+            v.Width = 500
+            v.Add("a", Filled(300, 200, Color.Red))
+            v.Add("b", Filled(100, 120, Color.Blue))
+            Dim bmp As Bitmap = v.Render()
+            AssertColor(Color.Blue, bmp, 184, 23)
+            AssertColor(Color.Blue, bmp, 283, 142)
+            AssertColor(v.BackColor, bmp, 183, 80)
+            AssertColor(v.BackColor, bmp, 284, 80)
+            AssertColor(v.BackColor, bmp, 230, 22)
+            AssertColor(v.BackColor, bmp, 230, 143)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GetStatusGivesImageSize()
         Using v As New Viewer()
             v.Add("a", Filled(30, 20, Color.Red))
@@ -123,6 +139,19 @@ Public Class ThumbViewer1Tests
             Assert.Throws(Of ArgumentOutOfRangeException)(Function() v.GetStatus(0))
             Assert.Equal(New Size(156, 0), v.AutoScrollMinSize)
             AssertTitleShown(v)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClearAllRepaints()
+        Using f As New Form(), v As New Viewer()
+            f.Controls.Add(v)
+            f.Show()
+            v.Add("a", Filled(30, 20, Color.Red))
+            Dim repainted As Boolean = False
+            AddHandler v.Invalidated, Sub(s, e) repainted = True
+            v.ClearAll()
+            Assert.True(repainted)
         End Using
     End Sub
 
