@@ -98,9 +98,9 @@ Public Class ThumbViewer1
     End Sub
 
     Public Sub Add(ByVal url As String, ByVal img As Image)
-        ' Widen the scroll area to one 156 px slot per image, counting the new one.
-        Me.AutoScrollMinSize = New Size(156 * (images.Count + 1), 0)
         If img IsNot Nothing Then
+            ' Widen the scroll area to one 156 px slot per image, counting the new one.
+            Me.AutoScrollMinSize = New Size(156 * (images.Count + 1), 0)
 
             ' Add url and image together so the two lists stay index-aligned.
             urls.Add(url)

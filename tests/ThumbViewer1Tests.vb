@@ -67,7 +67,7 @@ Public Class ThumbViewer1Tests
             Assert.False(v.Controls("LinkLabel1").Visible)
 
             v.Add("b", Nothing)
-            Assert.Equal(312, v.AutoScrollMinSize.Width)
+            Assert.Equal(156, v.AutoScrollMinSize.Width)
             Assert.Throws(Of ArgumentOutOfRangeException)(Function() v.GetStatus(1))
         End Using
     End Sub
