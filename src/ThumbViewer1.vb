@@ -57,16 +57,16 @@ Public Class ThumbViewer1
                 '左上座標を設定し、長方形を作成
                 Dim rect As New Rectangle((AutoScrollPosition.X + widthSpace) + (156 * i), heightSpace, sizeThumb, sizeThumb)
                 'サムネイルのサイズ
-                Dim imgheight As Integer
+                Dim longSide As Integer
 
                 ' Scale by the longer side so it becomes 146 px. For example, 300x200 draws as
                 ' 146x97. Smaller images keep their size.
-                imgheight = images(i).Size.Width
-                If imgheight < images(i).Size.Height Then imgheight = images(i).Size.Height
+                longSide = images(i).Size.Width
+                If longSide < images(i).Size.Height Then longSide = images(i).Size.Height
 
-                If imgheight > sizeThumb Then
-                    rect.Width = images(i).Size.Width * sizeThumb / imgheight
-                    rect.Height = images(i).Size.Height * sizeThumb / imgheight
+                If longSide > sizeThumb Then
+                    rect.Width = images(i).Size.Width * sizeThumb / longSide
+                    rect.Height = images(i).Size.Height * sizeThumb / longSide
                 Else
                     rect.Size = images(i).Size
                 End If
