@@ -111,7 +111,7 @@ Public Class ThumbViewer1
 
     Public Function GetStatus(ByVal i As Integer) As String
         Dim img As Image = CType(images(i), Image)
-        Return CType(String.Format("{0}x{1}", img.Width, img.Height), String)
+        Return String.Format("{0}x{1}", img.Width, img.Height)
     End Function
 
     Private Sub ThumbViewer1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
