@@ -119,9 +119,9 @@ Public Class ThumbViewer1
             ' Repaint only when the hovered slot changes. Slots past the last image keep the old
             ' highlight.
             If onmouse <> (e.X - AutoScrollPosition.X) \ 156 Then
-                Dim cnt As Integer = (e.X - AutoScrollPosition.X) \ 156
+                Dim index As Integer = (e.X - AutoScrollPosition.X) \ 156
 
-                If cnt <= images.Count - 1 Then
+                If index <= images.Count - 1 Then
                     onmouse = (e.X - AutoScrollPosition.X) \ 156
 
                     Me.Invalidate()
@@ -132,7 +132,7 @@ Public Class ThumbViewer1
 
     Private Sub ThumbViewer1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         '変数宣言
-        Dim cnt As Integer
+        Dim index As Integer
         Dim dragData As System.Windows.Forms.DataObject
         Dim fileNames() As String
         Dim img As Image
@@ -140,9 +140,9 @@ Public Class ThumbViewer1
         ' Clicks beyond the last thumbnail start no drag.
         If images.Count > (e.X - AutoScrollPosition.X) \ 156 Then
             '表示されているジャケット画像かどうか
-            cnt = (e.X - AutoScrollPosition.X) \ 156
+            index = (e.X - AutoScrollPosition.X) \ 156
 
-            img = CType(images(cnt), Image)
+            img = CType(images(index), Image)
 
             'FileDrop
             img.Save("temp.jpg")
